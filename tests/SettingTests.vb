@@ -17,13 +17,16 @@ Public Class SettingTests
         window.Dispose()
     End Sub
 
+    Private Function TextBoxes() As String()
+        Return {window.txtTelNo.Text, window.txtContext.Text, window.txtSipIp.Text, window.txtSipUser.Text,
+                window.txtSipPass.Text, window.txtSipPort.Text, window.txtAlertInfo.Text, window.txtPrefix.Text}
+    End Function
+
     <Fact>
     Public Sub OpeningOnANewMachineShowsTheDefaults()
         window.Show()
 
-        Assert.Equal({"", "default", "127.0.0.1", "mark", "mysecret", "5038", "", ""},
-                     {window.txtTelNo.Text, window.txtContext.Text, window.txtSipIp.Text, window.txtSipUser.Text,
-                      window.txtSipPass.Text, window.txtSipPort.Text, window.txtAlertInfo.Text, window.txtPrefix.Text})
+        Assert.Equal({"", "default", "127.0.0.1", "mark", "mysecret", "5038", "", ""}, TextBoxes())
         Assert.True(window.rdoCheck1.Checked)
         Assert.True(window.rdoMenu2.Checked)
         Assert.False(window.chkCallto.Checked)
@@ -47,9 +50,7 @@ Public Class SettingTests
 
         window.Show()
 
-        Assert.Equal({"SIP/201", "office", "127.0.0.2", "dialer", "s3cret", "5039", "<urn:alert>", "0"},
-                     {window.txtTelNo.Text, window.txtContext.Text, window.txtSipIp.Text, window.txtSipUser.Text,
-                      window.txtSipPass.Text, window.txtSipPort.Text, window.txtAlertInfo.Text, window.txtPrefix.Text})
+        Assert.Equal({"SIP/201", "office", "127.0.0.2", "dialer", "s3cret", "5039", "<urn:alert>", "0"}, TextBoxes())
         Assert.True(window.rdoCheck2.Checked)
         Assert.True(window.rdoMenu1.Checked)
         Assert.True(window.chkCallto.Checked)
