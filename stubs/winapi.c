@@ -37,10 +37,10 @@ static void map_path(const char *in, char *out, size_t size)
     }
 }
 
-static char *read_file(const char *file)
+/* Maps file into path (4096 bytes) and returns what it holds, or NULL where it can't be read. */
+static char *read_file(const char *file, char *path)
 {
-    char path[4096];
-    map_path(file, path, sizeof path);
+    map_path(file, path, 4096);
     FILE *f = fopen(path, "rb");
     if (!f) return NULL;
     fseek(f, 0, SEEK_END);
@@ -104,7 +104,7 @@ static int find_key(char *text, const char *section, const char *key,
 int GetPrivateProfileString(const char *section, const char *key, const char *deflt,
                             char *buffer, int size, const char *file)
 {
-    char *text = read_file(file), *value, *line, *next;
+    char path[4096], *text = read_file(file, path), *value, *line, *next;
     size_t len;
     if (size <= 0) { free(text); return 0; }
     if (!text || !find_key(text, section, key, &value, &len, &line, &next)) {
@@ -123,7 +123,7 @@ int GetPrivateProfileString(const char *section, const char *key, const char *de
 
 int GetPrivateProfileInt(const char *section, const char *key, int deflt, const char *file)
 {
-    char *text = read_file(file), *value, *line, *next;
+    char path[4096], *text = read_file(file, path), *value, *line, *next;
     size_t len;
     int result = deflt;
     if (text && find_key(text, section, key, &value, &len, &line, &next))
@@ -135,11 +135,10 @@ int GetPrivateProfileInt(const char *section, const char *key, int deflt, const 
 int WritePrivateProfileString(const char *section, const char *key, const char *value,
                               const char *file)
 {
-    char path[4096], *text = read_file(file), *old, *line, *next;
+    char path[4096], *text = read_file(file, path), *old, *line, *next;
     size_t len;
     if (!text) text = calloc(1, 1);
     int found = find_key(text, section, key, &old, &len, &line, &next);
-    map_path(file, path, sizeof path);
     FILE *f = fopen(path, "wb");
     if (!f) { free(text); return 0; }
     if (!line) {
