@@ -47,23 +47,23 @@ Module AMIServer
                 Case "login"
                     loggedIn = Value(action, "username") = user AndAlso Value(action, "secret") = secret
                     If loggedIn Then
-                        Reply(stream, "Response: Success" & vbCrLf & "Message: Authentication accepted" & vbCrLf & vbCrLf)
+                        Answer(stream, "Success", "Authentication accepted")
                     Else
-                        Reply(stream, "Response: Error" & vbCrLf & "Message: Authentication failed" & vbCrLf & vbCrLf)
+                        Answer(stream, "Error", "Authentication failed")
                     End If
                 Case "originate"
                     If loggedIn AndAlso Value(action, "channel") <> "" AndAlso Value(action, "exten") <> "" Then
                         Console.WriteLine("Originate channel=[" & Value(action, "channel") & "] context=[" & Value(action, "context") &
                                           "] exten=[" & Value(action, "exten") & "] variable=[" & Value(action, "variable") & "]")
-                        Reply(stream, "Response: Success" & vbCrLf & "Message: Originate queued" & vbCrLf & vbCrLf)
+                        Answer(stream, "Success", "Originate queued")
                     Else
-                        Reply(stream, "Response: Error" & vbCrLf & "Message: Originate refused" & vbCrLf & vbCrLf)
+                        Answer(stream, "Error", "Originate refused")
                     End If
                 Case "logoff"
-                    Reply(stream, "Response: Goodbye" & vbCrLf & "Message: Logged off" & vbCrLf & vbCrLf)
+                    Answer(stream, "Goodbye", "Logged off")
                     Exit Sub
                 Case Else
-                    Reply(stream, "Response: Error" & vbCrLf & "Message: Unknown action" & vbCrLf & vbCrLf)
+                    Answer(stream, "Error", "Unknown action")
             End Select
         Loop
     End Sub
@@ -73,6 +73,11 @@ Module AMIServer
         If action.TryGetValue(key, found) Then Return found
         Return ""
     End Function
+
+    ''' <summary>A reply to an action: its response and message, ended by a blank line.</summary>
+    Private Sub Answer(ByVal stream As NetworkStream, ByVal response As String, ByVal message As String)
+        Reply(stream, "Response: " & response & vbCrLf & "Message: " & message & vbCrLf & vbCrLf)
+    End Sub
 
     Private Sub Reply(ByVal stream As NetworkStream, ByVal text As String)
         Dim bytes As Byte() = Encoding.ASCII.GetBytes(text)
