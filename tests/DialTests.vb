@@ -70,9 +70,10 @@ Public Class DialTests
         ' A server whose greeting names another version.
         Dim other As New TcpListener(IPAddress.Loopback, 0)
         other.Start()
+        Dim greeting As Byte() = Encoding.ASCII.GetBytes("Asterisk Call Manager/2.0.0" & vbCrLf)
         Dim greeter As Task = Task.Run(Sub()
                                            Using client As TcpClient = other.AcceptTcpClient()
-                                               client.GetStream().Write(Encoding.ASCII.GetBytes("Asterisk Call Manager/2.0.0" & vbCrLf), 0, 29)
+                                               client.GetStream().Write(greeting, 0, greeting.Length)
                                                client.GetStream().ReadByte()
                                            End Using
                                        End Sub)
