@@ -38,6 +38,9 @@ Public Class RegiProtocolTests
 
     <Fact>
     Public Sub RestoreRemovesASchemeThatWasNotThereBefore()
+        ' On a first run there is no data folder yet; linking again, as a reinstall does, keeps "no".
+        IO.Directory.Delete(DataFolder, True)
+        RunProgram("RegiProtocol.exe", "AMI 1 0")
         RunProgram("RegiProtocol.exe", "AMI 1 0")
         Assert.Equal("no", Settings.IniGetKey("callto"))
         Assert.Equal(DialerCommand, RegistryValue("callto\shell\open\command"))

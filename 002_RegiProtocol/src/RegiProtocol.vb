@@ -74,7 +74,8 @@ Module RegiProtocol
             Return True
         End If
         RegistryKeyObj.Close()
-        IniSetKey(key, "yes")
+        ' A "no" from an earlier run is kept, like the icon and command below.
+        If IniGetKey(key) <> "no" Then IniSetKey(key, "yes")
 
         'デフォルトアイコン登録を確認する
         'まずはiniファイルから取得

@@ -252,6 +252,10 @@ Public Class Common
     ''' The result is nonzero on success and zero on failure. The section is named by key.
     ''' </summary>
     Public Shared Function IniSetKey(ByVal key As String, ByVal setvalue As String) As Integer
+        If Not (System.IO.File.Exists(iniDataPath)) Then
+            System.IO.Directory.CreateDirectory(iniDataPath)
+
+        End If
         Return WritePrivateProfileString(key, "key", setvalue.Trim, iniRegiName)
     End Function
     Public Shared Function IniSetDefaultIcon(ByVal key As String, ByVal setvalue As String) As Integer
