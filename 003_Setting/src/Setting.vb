@@ -127,7 +127,9 @@ Public Class Setting
 
         Try
             ' This blocks the window until the helper exits.
-            Process.Start(PRCS).WaitForExit()
+            Using helper As Process = Process.Start(PRCS)
+                helper.WaitForExit()
+            End Using
 
         Catch ex As Win32Exception
             MsgBox("適用できませんでした。")
