@@ -225,8 +225,8 @@ Public Class Common
     Public Shared Function IniSetKey(ByVal key As String, ByVal setvalue As String) As Integer
         ' WritePrivateProfileString creates the file and section when they are missing. It returns
         ' nonzero on success and 0 on failure. The value is trimmed first, so a Nothing argument
-        ' throws. It does not create a missing folder, so this first write of a save makes the data
-        ' folder as the getters do.
+        ' throws. The API does not create a missing folder, so this first write of a save makes the
+        ' data folder as the getters do.
         If System.IO.File.Exists(iniDataPath) = False Then
             System.IO.Directory.CreateDirectory(iniDataPath)
         End If
