@@ -12,20 +12,20 @@ Module AMIDialer
             Dim user As String = Common.IniGetSipUser
             Dim password As String = Common.IniGetSipPass
             Dim port As Integer = Common.IniGetSipPort
-            Dim extention As String = Common.IniGetTelno
+            Dim channel As String = Common.IniGetTelno
             Dim context As String = Common.IniGetContext
             ' Non-digits are dropped before the prefix is added. Prefix "0" with "03-1234-5678"
             ' gives "00312345678".
-            Dim prefix As String = Common.IniGetPrefix + Regex.Replace(tels(1), "[^0-9]", "")
+            Dim extention As String = Common.IniGetPrefix + Regex.Replace(tels(1), "[^0-9]", "")
             Dim alert As String = Common.IniGetAlertInfo
             Dim sipheader As String = ""
             If alert <> "" Then
-                sipheader = "SIPADDHEADER=Alert-Info: " + Common.IniGetAlertInfo
+                sipheader = "SIPADDHEADER=Alert-Info: " + alert
             End If
 
-            ' The extension is the channel that rings first. The prefixed number is then dialed in
-            ' the configured context.
-            If AMIDial(host, user, password, port, extention, context, prefix, sipheader) = False Then
+            ' The phone's own channel rings first. The prefixed number is then dialed in the
+            ' configured context.
+            If AMIDial(host, user, password, port, channel, context, extention, sipheader) = False Then
                 MsgBox("ダイヤル発信時にエラーが発生しました。ダイヤラー設定画面を開き再設定を行ってください。", MsgBoxStyle.OkOnly, "エラー発生")
             End If
 
