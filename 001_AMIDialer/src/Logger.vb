@@ -83,15 +83,15 @@ Public Class Logger
         ' to the caller.
         Try
             Dim dtNow As DateTime = Now
-            Dim dd As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Lanvozo\Dialer\log"
-            System.IO.Directory.CreateDirectory(dd)
+            Dim logFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Lanvozo\Dialer\log"
+            System.IO.Directory.CreateDirectory(logFolder)
             ' Only the day of month names the file, so each file is reused every month. On the
             ' 15th, lines go to Logger_15.log.
-            Dim path As String = dd + "\" & m_FileName & "_" & dtNow.ToString("dd") & m_Extension
+            Dim path As String = logFolder + "\" & m_FileName & "_" & dtNow.ToString("dd") & m_Extension
             ' Clears tomorrow's file on every write so last month's lines are gone before that day
             ' starts. On the 31st this removes the _01 file. File.Delete does not throw when the
             ' file is absent.
-            Call System.IO.File.Delete(dd + "\" & m_FileName & "_" & dtNow.AddDays(1).ToString("dd") & m_Extension)
+            Call System.IO.File.Delete(logFolder + "\" & m_FileName & "_" & dtNow.AddDays(1).ToString("dd") & m_Extension)
 
             Dim lvlMsg As String = ""
             Select Case lvl
@@ -104,16 +104,16 @@ Public Class Logger
             End Select
             Dim str As String = dtNow.ToString("yyyy/MM/dd HH:mm:ss.fff") & " " & lvlMsg & msg
             If ex IsNot Nothing Then str &= vbCrLf & vbTab & ex.ToString
-            Dim stbbWrite As System.IO.StreamWriter = Nothing
+            Dim writer As System.IO.StreamWriter = Nothing
             Try
                 ' True appends to the existing file instead of replacing it.
-                stbbWrite = New System.IO.StreamWriter(path, True, System.Text.Encoding.UTF8)
-                stbbWrite.WriteLine(str)
+                writer = New System.IO.StreamWriter(path, True, System.Text.Encoding.UTF8)
+                writer.WriteLine(str)
             Catch ex1 As Exception
 
             Finally
-                If stbbWrite IsNot Nothing Then
-                    stbbWrite.Close()
+                If writer IsNot Nothing Then
+                    writer.Close()
                 End If
             End Try
 
