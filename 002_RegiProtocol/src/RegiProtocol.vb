@@ -164,15 +164,15 @@ Module RegiProtocol
 
         'iniファイルに保存されているデフォルトアイコンに戻す
         'アイコン
-        Dim defaulticon As String = ""
+        Dim existedBefore As String = ""
 
-        defaulticon = IniGetKey(key)
+        existedBefore = IniGetKey(key)
         ' An empty marker means SaveRegist never ran for this scheme, so there is nothing to
         ' restore.
-        If defaulticon = "" Then
+        If existedBefore = "" Then
             'コールトゥの登録情報なし
             Return True
-        ElseIf defaulticon = "no" Then
+        ElseIf existedBefore = "no" Then
             'コールトゥの登録情報無し
             RegistryKeyObj = Registry.ClassesRoot.OpenSubKey(key, False)
             If RegistryKeyObj IsNot Nothing Then

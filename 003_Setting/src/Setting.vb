@@ -15,10 +15,10 @@ Public Class Setting
 
     Private Sub Setting_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim strDirName As String
-        Dim strSec As String
+        Dim strMethod As String
 
         strDirName = Application.StartupPath
-        strSec = IniGetMethod()
+        strMethod = IniGetMethod()
 
         txtTelNo.Text = IniGetTelno
         txtContext.Text = IniGetContext
@@ -45,13 +45,13 @@ Public Class Setting
         ' The box is ticked only on an exact match with the command the helper writes. For
         ' example, startup "C:\App" and method "X" give "C:\App\XDialer.exe" "%1". Any other
         ' handler, or a missing key, leaves it unticked.
-        If GetRegiCommand("callto") = """" & strDirName & "\" & strSec & "Dialer.exe"" ""%1""" Then
+        If GetRegiCommand("callto") = """" & strDirName & "\" & strMethod & "Dialer.exe"" ""%1""" Then
             chkCallto.Checked = True
         Else
             chkCallto.Checked = False
         End If
 
-        If GetRegiCommand("tel") = """" & strDirName & "\" & strSec & "Dialer.exe"" ""%1""" Then
+        If GetRegiCommand("tel") = """" & strDirName & "\" & strMethod & "Dialer.exe"" ""%1""" Then
             chkTel.Checked = True
         Else
             chkTel.Checked = False
@@ -89,10 +89,10 @@ Public Class Setting
     Private Sub btnExtenApply_Click(sender As Object, e As EventArgs) Handles btnExtenApply.Click
         Dim strExe As String
         Dim PRCS As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo
-        Dim strSec As String
+        Dim strMethod As String
 
         strExe = Application.StartupPath & "\RegiProtocol.exe"
-        strSec = IniGetMethod()
+        strMethod = IniGetMethod()
 
         If Not File.Exists(strExe) Then
             MsgBox("必要なアプリケーションが見つかりません。再インストールを行ってください。" & vbCrLf & strExe)
@@ -108,15 +108,15 @@ Public Class Setting
             If chkTel.Checked = True Then
                 ' The helper receives the method, then one flag each for callto and tel, where 1
                 ' links and 0 unlinks. For example, "X 1 0" links callto only.
-                PRCS.Arguments = strSec & " 1 1"
+                PRCS.Arguments = strMethod & " 1 1"
             Else
-                PRCS.Arguments = strSec & " 1 0"
+                PRCS.Arguments = strMethod & " 1 0"
             End If
         Else
             If chkTel.Checked = True Then
-                PRCS.Arguments = strSec & " 0 1"
+                PRCS.Arguments = strMethod & " 0 1"
             Else
-                PRCS.Arguments = strSec & " 0 0"
+                PRCS.Arguments = strMethod & " 0 0"
             End If
         End If
 
