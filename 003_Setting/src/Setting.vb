@@ -8,7 +8,7 @@ Public Class Setting
     End Function
 
     ' BCM_SETSHIELD (0x0000160C)をコード中に記述している箇所がある
-    Private Const BCM_FIRST As Integer = &H1600& 'Normal button
+    Private Const BCM_FIRST As Integer = &H1600 'Normal button
     Private Const BCM_SETSHIELD As Integer = (BCM_FIRST + &HC)
 
     Public gPcIp As String
