@@ -54,8 +54,7 @@ Public Class Common
         ' is not checked.
         GetPrivateProfileString(key, "key", "", getSt, getSt.Capacity, iniRegiName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -69,8 +68,7 @@ Public Class Common
 
         GetPrivateProfileString(key, "defaultIcon", "", getSt, getSt.Capacity, iniRegiName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -84,8 +82,7 @@ Public Class Common
 
         GetPrivateProfileString(key, "command", "", getSt, getSt.Capacity, iniRegiName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -98,8 +95,7 @@ Public Class Common
         ' yields "AMI".
         GetPrivateProfileString("global", "method", "AMI", getSt, getSt.Capacity, iniExeName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -110,9 +106,7 @@ Public Class Common
         End If
 
         ' A missing key yields 0.
-        Dim ret As Integer = GetPrivateProfileInt("pc", "dialog", 0, iniDataName)
-
-        Return ret
+        Return GetPrivateProfileInt("pc", "dialog", 0, iniDataName)
 
     End Function
 
@@ -126,8 +120,7 @@ Public Class Common
 
         GetPrivateProfileString("pc", "ip", "0.0.0.0", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -138,9 +131,7 @@ Public Class Common
         End If
 
         ' A missing key yields 1.
-        Dim ret As Integer = GetPrivateProfileInt("pc", "position", 1, iniDataName)
-
-        Return ret
+        Return GetPrivateProfileInt("pc", "position", 1, iniDataName)
 
     End Function
 
@@ -154,8 +145,7 @@ Public Class Common
 
         GetPrivateProfileString("tel", "ip", "0.0.0.0", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -170,8 +160,7 @@ Public Class Common
         ' Empty when unset. Main passes this value as the channel to ring.
         GetPrivateProfileString("tel", "exten", "", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -186,8 +175,7 @@ Public Class Common
         ' A missing context falls back to "default".
         GetPrivateProfileString("tel", "context", "default", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -202,8 +190,7 @@ Public Class Common
         ' Without a setting, the manager connection goes to the local machine.
         GetPrivateProfileString("sip", "ip", "127.0.0.1", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -218,8 +205,7 @@ Public Class Common
         ' Both user and password fall back to built-in values when unset.
         GetPrivateProfileString("sip", "user", "mark", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -233,8 +219,7 @@ Public Class Common
 
         GetPrivateProfileString("sip", "password", "mysecret", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -245,9 +230,7 @@ Public Class Common
         End If
 
         ' 5038 is the usual Asterisk Manager Interface port.
-        Dim ret As Integer = GetPrivateProfileInt("sip", "port", 5038, iniDataName)
-
-        Return ret
+        Return GetPrivateProfileInt("sip", "port", 5038, iniDataName)
 
     End Function
 
@@ -262,8 +245,7 @@ Public Class Common
         ' An empty default means Main adds no Alert-Info header.
         GetPrivateProfileString("sip", "alertinfo", "", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -278,8 +260,7 @@ Public Class Common
         ' An empty default means the digits are dialed with nothing in front.
         GetPrivateProfileString("plan", "prefix", "", getSt, getSt.Capacity, iniDataName)
 
-        Dim returnSt As String = getSt.ToString()
-        Return returnSt
+        Return getSt.ToString()
 
     End Function
 
@@ -289,25 +270,19 @@ Public Class Common
 
         ' Surrounding spaces are removed before writing, and a Nothing setvalue throws at Trim.
         ' The API returns nonzero on success and 0 on failure.
-        Dim ret As Integer = WritePrivateProfileString(key, "key", setvalue.Trim, iniRegiName)
-
-        Return ret
+        Return WritePrivateProfileString(key, "key", setvalue.Trim, iniRegiName)
 
     End Function
 
     Public Shared Function IniSetDefaultIcon(ByVal key As String, ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString(key, "defaultIcon", setvalue.Trim, iniRegiName)
-
-        Return ret
+        Return WritePrivateProfileString(key, "defaultIcon", setvalue.Trim, iniRegiName)
 
     End Function
 
     Public Shared Function IniSetCommand(ByVal key As String, ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString(key, "command", setvalue.Trim, iniRegiName)
-
-        Return ret
+        Return WritePrivateProfileString(key, "command", setvalue.Trim, iniRegiName)
 
     End Function
 
@@ -317,73 +292,55 @@ Public Class Common
     ''' </summary>
     Public Shared Function IniSetDialog(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("pc", "dialog", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("pc", "dialog", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetPcip(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("pc", "ip", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("pc", "ip", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetPosition(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("pc", "position", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("pc", "position", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetTelip(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("tel", "ip", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("tel", "ip", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetTelno(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("tel", "exten", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("tel", "exten", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetContext(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("tel", "context", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("tel", "context", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetSipip(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("sip", "ip", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("sip", "ip", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetSipUser(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("sip", "user", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("sip", "user", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetSipPass(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("sip", "password", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("sip", "password", setvalue.Trim, iniDataName)
 
     End Function
 
@@ -392,25 +349,19 @@ Public Class Common
     ''' </summary>
     Public Shared Function IniSetSipPort(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("sip", "port", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("sip", "port", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetAlertInfo(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("sip", "alertinfo", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("sip", "alertinfo", setvalue.Trim, iniDataName)
 
     End Function
 
     Public Shared Function IniSetPrefix(ByVal setvalue As String) As Integer
 
-        Dim ret As Integer = WritePrivateProfileString("plan", "prefix", setvalue.Trim, iniDataName)
-
-        Return ret
+        Return WritePrivateProfileString("plan", "prefix", setvalue.Trim, iniDataName)
 
     End Function
 
