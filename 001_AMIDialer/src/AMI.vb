@@ -29,7 +29,7 @@ Module AMI
         Dim tcp As TcpClient = Nothing
         Dim ns As NetworkStream = Nothing
         'データ送受信用byte配列
-        Dim sndData As Byte() = New Byte(1024) {}
+        Dim sndData As Byte()
         'データ格納用文字列
         Dim rcvString As String = ""
         Dim allString As String = ""
@@ -145,9 +145,8 @@ Module AMI
         ' New Byte(1024) holds 1025 bytes, because VB takes the upper bound.
         Dim rcvBytes As Byte() = New Byte(1024) {}
         Dim rcv_num As Integer
-        Dim msRcvData As MemoryStream = Nothing
+        Dim msRcvData As New MemoryStream()
 
-        msRcvData = New MemoryStream()
         Try
             Do
 
